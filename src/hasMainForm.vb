@@ -38,7 +38,7 @@ Public Class hasMainForm
 		entry.modDate = Format(dOldClock, "MM-dd-yyyy")
 		entry.modTime = Format(dOldClock, "HH:mm:ss")
 		entry.modifySysDate = tbSysDate.Text
-		agentService.transAgentEntryAsync(entry)
+		agentService.transAgentEntryAsync(entry, entry)
 	End Sub
 
 	' The agent's entry: the academy code of the setting, this PC's IPv4 and MAC addresses and
@@ -60,8 +60,10 @@ Public Class hasMainForm
 		Return entry
 	End Function
 
+	' Each call passes its own entry as userState: calls that share one cannot be outstanding together.
 	Friend Sub aliveSend()
-		agentService.agentAliveStatusAsync(agentEntry())
+		Dim entry As AgentService.AgentData = agentEntry()
+		agentService.agentAliveStatusAsync(entry, entry)
 	End Sub
 
 	Private Sub agentService_agentAliveStatusCompleted(ByVal sender As Object, ByVal e As AgentService.agentAliveStatusCompletedEventArgs) Handles agentService.agentAliveStatusCompleted

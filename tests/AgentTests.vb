@@ -174,7 +174,7 @@ Public Class ClockTests
         form.gdTickDate = form.gdTickDate.AddHours(-1)
         Tick(form)
         Dim dialog As hasAlertDialog = Application.OpenForms.OfType(Of hasAlertDialog)().Single()
-        Assert.True(Pump(Function() Received("transAgentEntry").Any()))
+        Assert.True(Pump(Function() Received("transAgentEntry").Any() AndAlso Received("agentAliveStatus").Count = 2))
         Dim report As Dictionary(Of String, String) = Received("transAgentEntry").Single()
         Dim oldClock As Date = Date.ParseExact(report("modDate") & " " & report("modTime"), "MM-dd-yyyy HH:mm:ss", Nothing)
         Dim newClock As Date = Date.ParseExact(report("modifySysDate"), "MM-dd-yyyy HH:mm:ss", Nothing)
