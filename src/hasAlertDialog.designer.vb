@@ -21,20 +21,20 @@ Partial Class hasAlertDialog
     Private Sub InitializeComponent()
 	Me.components = New System.ComponentModel.Container
 	Me.alertTimer = New System.Windows.Forms.Timer(Me.components)
-	Me.Label1 = New System.Windows.Forms.Label
+	Me.lblAlertMsg = New System.Windows.Forms.Label
 	Me.lblCloseRemainMsg = New System.Windows.Forms.Label
 	Me.SuspendLayout()
 	'
-	'Label1
+	'lblAlertMsg
 	'
-	Me.Label1.AutoSize = True
-	Me.Label1.Font = New System.Drawing.Font("굴림", 10.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(129, Byte))
-	Me.Label1.ForeColor = System.Drawing.Color.Red
-	Me.Label1.Location = New System.Drawing.Point(33, 23)
-	Me.Label1.Name = "Label1"
-	Me.Label1.Size = New System.Drawing.Size(466, 14)
-	Me.Label1.TabIndex = 1
-	Me.Label1.Text = "시간을 변경할 경우에는 관할 지방청의 감사대상이 될 수 있습니다."
+	Me.lblAlertMsg.AutoSize = True
+	Me.lblAlertMsg.Font = New System.Drawing.Font("굴림", 10.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(129, Byte))
+	Me.lblAlertMsg.ForeColor = System.Drawing.Color.Red
+	Me.lblAlertMsg.Location = New System.Drawing.Point(33, 23)
+	Me.lblAlertMsg.Name = "lblAlertMsg"
+	Me.lblAlertMsg.Size = New System.Drawing.Size(466, 14)
+	Me.lblAlertMsg.TabIndex = 1
+	Me.lblAlertMsg.Text = "시간을 변경할 경우에는 관할 지방청의 감사대상이 될 수 있습니다."
 	'
 	'lblCloseRemainMsg
 	'
@@ -52,7 +52,7 @@ Partial Class hasAlertDialog
 	Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
 	Me.ClientSize = New System.Drawing.Size(528, 99)
 	Me.Controls.Add(Me.lblCloseRemainMsg)
-	Me.Controls.Add(Me.Label1)
+	Me.Controls.Add(Me.lblAlertMsg)
 	Me.Font = New System.Drawing.Font("굴림", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(129, Byte))
 	Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
 	Me.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
@@ -68,6 +68,6 @@ Partial Class hasAlertDialog
 
 End Sub
 	Friend WithEvents alertTimer As System.Windows.Forms.Timer
-	Friend WithEvents Label1 As System.Windows.Forms.Label
+	Friend WithEvents lblAlertMsg As System.Windows.Forms.Label
 	Friend WithEvents lblCloseRemainMsg As System.Windows.Forms.Label
 End Class
